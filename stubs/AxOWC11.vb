@@ -77,7 +77,7 @@ Namespace AxOWC11
         Private WithEvents Book As New Workbook()
         Private oSelection As Range
         Private oActive As Range
-        Private anchor As Range
+        Private selAnchor As Range
         Private topRow As Integer = 1
         Private leftCol As Integer = 1
         Private bUpdating As Boolean = True
@@ -199,7 +199,7 @@ Namespace AxOWC11
         Private Sub SetSelection(ByVal r As Range, ByVal raise As Boolean)
             oSelection = r
             oActive = r.Cells(1, 1)
-            anchor = oActive
+            selAnchor = oActive
             If bUpdating Then Invalidate()
             If raise Then RaiseEvent SelectionChanging(Me, New ISpreadsheetEventSink_SelectionChangingEvent(r))
         End Sub
@@ -366,7 +366,7 @@ Namespace AxOWC11
 
         ''' <summary>Selects from the anchor cell to the target, keeping the anchor.</summary>
         Private Sub ExtendTo(ByVal target As Range)
-            Dim a = anchor
+            Dim a = selAnchor
             Dim r As New Range(ActiveSheet, Math.Min(a.Row, target.Row), Math.Min(a.Column, target.Column), Math.Max(a.Row2, target.Row2), Math.Max(a.Col2, target.Col2))
             oSelection = r
             Invalidate()
@@ -393,9 +393,9 @@ Namespace AxOWC11
                 Case Keys.Delete : DeleteSelectedRows()
             End Select
             If dr = 0 AndAlso dc = 0 Then Exit Sub
-            ' With Shift the corner opposite the anchor moves; otherwise the active cell does.
-            Dim r As Integer = If(Not e.Shift, oActive.Row, If(oSelection.Row = anchor.Row, oSelection.Row2, oSelection.Row))
-            Dim c As Integer = If(Not e.Shift, oActive.Column, If(oSelection.Column = anchor.Column, oSelection.Col2, oSelection.Column))
+            ' With Shift the corner opposite the selAnchor moves; otherwise the active cell does.
+            Dim r As Integer = If(Not e.Shift, oActive.Row, If(oSelection.Row = selAnchor.Row, oSelection.Row2, oSelection.Row))
+            Dim c As Integer = If(Not e.Shift, oActive.Column, If(oSelection.Column = selAnchor.Column, oSelection.Col2, oSelection.Column))
             r = Math.Max(1, Math.Min(Worksheet.MaxRows, r + dr))
             c = Math.Max(1, Math.Min(Worksheet.MaxCols, c + dc))
             Do While ActiveSheet.HiddenRows.Contains(r) AndAlso r > 1 AndAlso r < Worksheet.MaxRows
