@@ -483,19 +483,16 @@ Namespace AxOWC11
 
         ''' <summary>
         ''' Ends an edit of the cell with the text typed: EndEdit is raised with the final value and,
-        ''' unless cancelled, the cell takes it, a number where the text is one and the cell is not
-        ''' TEXT-formatted; SheetChange follows when the value changed.
+        ''' unless cancelled, the cell takes it; SheetChange follows when the value changed.
         ''' </summary>
         Public Sub SetCellText(ByVal cell As Range, ByVal s As String)
             Dim final As New [ByRef](s)
             Dim cancel As New [ByRef](False)
             RaiseEvent EndEdit(Me, New ISpreadsheetEventSink_EndEditEvent(True, final, cancel))
             If CBool(cancel.Value) Then Exit Sub
-            Dim v As Object = final.Value
-            Dim d As Double
-            If cell.NumberFormat <> "@" AndAlso TypeOf v Is String AndAlso Double.TryParse(v, d) Then v = d
-            If Object.Equals(cell.Value, v) OrElse (cell.Value Is Nothing AndAlso Object.Equals(v, "")) Then Exit Sub
-            cell.Value = v
+            Dim before As Object = cell.Value
+            cell.Value = final.Value
+            If Object.Equals(before, cell.Value) Then Exit Sub
             RaiseEvent SheetChange(Me, New ISpreadsheetEventSink_SheetChangeEvent(cell.Sheet, cell))
         End Sub
     End Class

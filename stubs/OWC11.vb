@@ -449,8 +449,17 @@ Namespace OWC11
                 Return First.Value
             End Get
             Set(ByVal v As Object)
+                ' As in the spreadsheet, text that reads as a number is stored as a number unless
+                ' the cell is TEXT-formatted.
+                Dim d As Double
                 For Each cl In AllCells(True)
-                    cl.Value = If(TypeOf v Is String AndAlso v = "", Nothing, v)
+                    If TypeOf v Is String AndAlso v = "" Then
+                        cl.Value = Nothing
+                    ElseIf TypeOf v Is String AndAlso cl.NumberFormat <> "@" AndAlso Double.TryParse(v, d) Then
+                        cl.Value = d
+                    Else
+                        cl.Value = v
+                    End If
                 Next
                 Sheet.Book.Touch()
             End Set

@@ -60,6 +60,19 @@ Public MustInherit Class UiTest
         End Try
     End Sub
 
+    ''' <summary>Loads a workbook of the tests' data into a pane as the program does: as its XMLURL.</summary>
+    Protected Shared Sub Fill(ByVal pane As AxOWC11.AxSpreadsheet, ByVal name As String)
+        pane.XMLURL = "file:" & Data(name)
+    End Sub
+
+    ''' <summary>A key pressed and released in a control, as the user types it.</summary>
+    Protected Shared Sub Key(ByVal c As Control, ByVal k As Keys)
+        Dim e As New KeyEventArgs(k)
+        For Each m In {"OnKeyDown", "OnKeyUp"}
+            c.GetType().GetMethod(m, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+        Next
+    End Sub
+
     ''' <summary>An answer that presses the button with this text.</summary>
     Protected Shared Function Press(ByVal text As String) As Action(Of Form)
         Return Sub(f) FindButton(f, text).PerformClick()
@@ -75,6 +88,7 @@ Public MustInherit Class UiTest
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Global.Reconciliation.My.MyProject.Forms.frmFind = Nothing
         Global.Reconciliation.My.MyProject.Forms.frmMain = Nothing
         Environment.CurrentDirectory = home
         Try
