@@ -69,10 +69,10 @@ Namespace Excel
         Public Sub New(ByVal file As String)
             sFile = Path.GetFullPath(file)
             Using s = IO.File.OpenRead(sFile)
-                Dim head(4) As Byte
+                Dim head(7) As Byte
                 s.Read(head, 0, head.Length)
                 s.Position = 0
-                If Text.Encoding.ASCII.GetString(head).StartsWith("<?xml") Then
+                If Text.Encoding.UTF8.GetString(head).TrimStart(ChrW(&HFEFF)).StartsWith("<?xml") Then
                     s.Close()
                     XmlSpreadsheet.Load(Book, sFile)
                     FileFormat = xlXMLSpreadsheet

@@ -73,18 +73,26 @@ Public MustInherit Class UiTest
         Next
     End Sub
 
-    ''' <summary>An answer that presses the button with this text.</summary>
-    Protected Shared Function Press(ByVal text As String) As Action(Of Form)
-        Return Sub(f) FindButton(f, text).PerformClick()
+    ''' <summary>An answer to the open-file dialog: types the file name and presses Open.</summary>
+    Protected Shared Function Choose(ByVal file As String) As Action(Of Form)
+        Return Sub(f)
+                   AllControls(f).OfType(Of ComboBox)().First(Function(c) c.Text = "").Text = file
+                   Press("Open")(f)
+               End Sub
     End Function
 
-    Private Shared Function FindButton(ByVal c As Control, ByVal text As String) As Button
+    Private Shared Iterator Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
         For Each x As Control In c.Controls
-            If TypeOf x Is Button AndAlso x.Text.Replace("&", "") = text Then Return x
-            Dim b = FindButton(x, text)
-            If b IsNot Nothing Then Return b
+            Yield x
+            For Each y In AllControls(x)
+                Yield y
+            Next
         Next
-        Return Nothing
+    End Function
+
+    ''' <summary>An answer that presses the button with this text.</summary>
+    Protected Shared Function Press(ByVal text As String) As Action(Of Form)
+        Return Sub(f) AllControls(f).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
