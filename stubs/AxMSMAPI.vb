@@ -5,15 +5,12 @@ Imports System.Net.Mail
 
 Namespace AxMSMAPI
 
-    Public Class AxMAPISession
+    ''' <summary>What the designer sets on both controls; neither is seen on the form.</summary>
+    Public MustInherit Class MapiControl
         Inherits Control
         Implements System.ComponentModel.ISupportInitialize
 
-        Private Shared lastId As Integer
-
         Public Property OcxState As AxHost.State
-        ''' <summary>The session's number while signed on; 0 otherwise.</summary>
-        Public Property SessionID As Integer
 
         Public Sub New()
             Visible = False
@@ -24,6 +21,15 @@ Namespace AxMSMAPI
 
         Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
         End Sub
+    End Class
+
+    Public Class AxMAPISession
+        Inherits MapiControl
+
+        Private Shared lastId As Integer
+
+        ''' <summary>The session's number while signed on; 0 otherwise.</summary>
+        Public Property SessionID As Integer
 
         Public Sub SignOn()
             lastId += 1
@@ -36,26 +42,14 @@ Namespace AxMSMAPI
     End Class
 
     Public Class AxMAPIMessages
-        Inherits Control
-        Implements System.ComponentModel.ISupportInitialize
+        Inherits MapiControl
 
-        Public Property OcxState As AxHost.State
         Public Property SessionID As Integer
         Public Property RecipAddress As String = ""
         Public Property AddressResolveUI As Boolean
         Public Property MsgSubject As String = ""
         Public Property MsgNoteText As String = ""
         Public Property AttachmentPathName As String = ""
-
-        Public Sub New()
-            Visible = False
-        End Sub
-
-        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
-        End Sub
-
-        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
-        End Sub
 
         ''' <summary>The folder that sent messages are placed in.</summary>
         Public Shared ReadOnly Property Outbox As String

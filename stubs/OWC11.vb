@@ -330,21 +330,21 @@ Namespace OWC11
         End Property
 
         Friend Function Pick(ByVal RowIndex As Object, Optional ByVal ColumnIndex As Object = Nothing) As Range
-                If RowIndex Is Nothing Then Return Me
-                Dim i As Integer = CInt(RowIndex)
-                If ColumnIndex IsNot Nothing Then
-                    Dim r As Integer = Row + i - 1
-                    Dim c As Integer = Column + CInt(ColumnIndex) - 1
+            If RowIndex Is Nothing Then Return Me
+            Dim i As Integer = CInt(RowIndex)
+            If ColumnIndex IsNot Nothing Then
+                Dim r As Integer = Row + i - 1
+                Dim c As Integer = Column + CInt(ColumnIndex) - 1
+                Return New Range(Sheet, r, c, r, c)
+            End If
+            Select Case Kind
+                Case RangeKind.Rows : Return New Range(Sheet, Row + i - 1, Column, Row + i - 1, Col2, RangeKind.Rows)
+                Case RangeKind.Columns : Return New Range(Sheet, Row, Column + i - 1, Row2, Column + i - 1, RangeKind.Columns)
+                Case Else
+                    Dim r As Integer = Row + (i - 1) \ ColCount
+                    Dim c As Integer = Column + (i - 1) Mod ColCount
                     Return New Range(Sheet, r, c, r, c)
-                End If
-                Select Case Kind
-                    Case RangeKind.Rows : Return New Range(Sheet, Row + i - 1, Column, Row + i - 1, Col2, RangeKind.Rows)
-                    Case RangeKind.Columns : Return New Range(Sheet, Row, Column + i - 1, Row2, Column + i - 1, RangeKind.Columns)
-                    Case Else
-                        Dim r As Integer = Row + (i - 1) \ ColCount
-                        Dim c As Integer = Column + (i - 1) Mod ColCount
-                        Return New Range(Sheet, r, c, r, c)
-                End Select
+            End Select
         End Function
 
         Public ReadOnly Property Cells(Optional ByVal RowIndex As Object = Nothing, Optional ByVal ColumnIndex As Object = Nothing) As Range
