@@ -24,36 +24,18 @@ Namespace AxOWC11
     End Class
 
     Public Class ISpreadsheetEventSink_SelectionChangingEvent
-        Public range As Range
-        Public Sub New(ByVal r As Range)
-            range = r
-        End Sub
     End Class
 
     Public Class ISpreadsheetEventSink_SheetActivateEvent
-        Public sh As Worksheet
-        Public Sub New(ByVal s As Worksheet)
-            sh = s
-        End Sub
     End Class
 
     Public Class ISpreadsheetEventSink_SheetChangeEvent
-        Public sh As Worksheet
-        Public target As Range
-        Public Sub New(ByVal s As Worksheet, ByVal t As Range)
-            sh = s
-            target = t
-        End Sub
     End Class
 
     Public Class ISpreadsheetEventSink_EndEditEvent
-        Public accept As Boolean
         Public finalValue As [ByRef]
-        Public cancel As [ByRef]
-        Public Sub New(ByVal a As Boolean, ByVal v As [ByRef], ByVal c As [ByRef])
-            accept = a
+        Public Sub New(ByVal v As [ByRef])
             finalValue = v
-            cancel = c
         End Sub
     End Class
 
@@ -155,24 +137,19 @@ Namespace AxOWC11
         End Property
 
         ''' <summary>Setting "file:" and a path loads that XML Spreadsheet file as the workbook.</summary>
-        Public Property XMLURL As String
-            Get
-                Return sUrl
-            End Get
+        Public WriteOnly Property XMLURL As String
             Set(ByVal value As String)
                 Dim f As String = If(value.StartsWith("file:", StringComparison.OrdinalIgnoreCase), value.Substring(5), value)
                 Dim nb As New Workbook()
                 XmlSpreadsheet.Load(nb, f)
-                sUrl = value
                 Book = nb
                 topRow = 1
                 leftCol = 1
                 SetSelection(ActiveSheet.Cells(1, 1), False)
                 Invalidate()
-                RaiseEvent SheetActivate(Me, New ISpreadsheetEventSink_SheetActivateEvent(ActiveSheet))
+                RaiseEvent SheetActivate(Me, New ISpreadsheetEventSink_SheetActivateEvent())
             End Set
         End Property
-        Private sUrl As String = ""
 
         ''' <summary>Writes the whole workbook to a file as XML Spreadsheet.</summary>
         Public Sub Export(Optional ByVal Filename As String = "", Optional ByVal Action As SheetExportActionEnum = SheetExportActionEnum.ssExportActionNone,
@@ -185,7 +162,7 @@ Namespace AxOWC11
             leftCol = 1
             SetSelection(sh.Cells(1, 1), False)
             Invalidate()
-            RaiseEvent SheetActivate(Me, New ISpreadsheetEventSink_SheetActivateEvent(sh))
+            RaiseEvent SheetActivate(Me, New ISpreadsheetEventSink_SheetActivateEvent())
         End Sub
 
         Private Sub Book_Selected(ByVal r As Range) Handles Book.Selected
@@ -201,7 +178,7 @@ Namespace AxOWC11
             oActive = r.Cells(1, 1)
             selAnchor = oActive
             If bUpdating Then Invalidate()
-            If raise Then RaiseEvent SelectionChanging(Me, New ISpreadsheetEventSink_SelectionChangingEvent(r))
+            If raise Then RaiseEvent SelectionChanging(Me, New ISpreadsheetEventSink_SelectionChangingEvent())
         End Sub
 
         ' ---- Screen ----
@@ -370,7 +347,7 @@ Namespace AxOWC11
             Dim r As New Range(ActiveSheet, Math.Min(a.Row, target.Row), Math.Min(a.Column, target.Column), Math.Max(a.Row2, target.Row2), Math.Max(a.Col2, target.Col2))
             oSelection = r
             Invalidate()
-            RaiseEvent SelectionChanging(Me, New ISpreadsheetEventSink_SelectionChangingEvent(r))
+            RaiseEvent SelectionChanging(Me, New ISpreadsheetEventSink_SelectionChangingEvent())
         End Sub
 
         Protected Overrides Function IsInputKey(ByVal keyData As Keys) As Boolean
@@ -482,18 +459,16 @@ Namespace AxOWC11
         End Sub
 
         ''' <summary>
-        ''' Ends an edit of the cell with the text typed: EndEdit is raised with the final value and,
-        ''' unless cancelled, the cell takes it; SheetChange follows when the value changed.
+        ''' Ends an edit of the cell with the text typed: EndEdit is raised with the final value, the
+        ''' cell takes it; SheetChange follows when the value changed.
         ''' </summary>
         Public Sub SetCellText(ByVal cell As Range, ByVal s As String)
             Dim final As New [ByRef](s)
-            Dim cancel As New [ByRef](False)
-            RaiseEvent EndEdit(Me, New ISpreadsheetEventSink_EndEditEvent(True, final, cancel))
-            If CBool(cancel.Value) Then Exit Sub
+            RaiseEvent EndEdit(Me, New ISpreadsheetEventSink_EndEditEvent(final))
             Dim before As Object = cell.Value
             cell.Value = final.Value
             If Object.Equals(before, cell.Value) Then Exit Sub
-            RaiseEvent SheetChange(Me, New ISpreadsheetEventSink_SheetChangeEvent(cell.Sheet, cell))
+            RaiseEvent SheetChange(Me, New ISpreadsheetEventSink_SheetChangeEvent())
         End Sub
     End Class
 End Namespace

@@ -10,18 +10,14 @@ Namespace OWC11
 
     Public Enum SheetExportActionEnum
         ssExportActionNone = 0
-        ssExportActionOpenInExcel = 1
     End Enum
 
     Public Enum SheetExportFormat
-        ssExportAsAppropriate = 0
         ssExportXMLSpreadsheet = 1
-        ssExportHTML = 2
     End Enum
 
     Public Enum XlSearchDirection
         xlNext = 1
-        xlPrevious = 2
     End Enum
 
     ''' <summary>A value passed by reference to an event handler, as the control's events do.</summary>
@@ -83,7 +79,6 @@ Namespace OWC11
     End Class
 
     Public Class Worksheets
-        Implements IEnumerable
         Private ReadOnly book As Workbook
         Public Sub New(ByVal wb As Workbook)
             book = wb
@@ -93,14 +88,9 @@ Namespace OWC11
                 Return book.Sheets.Count
             End Get
         End Property
-        Default Public ReadOnly Property Item(ByVal index As Object) As Worksheet
+        Default Public ReadOnly Property Item(ByVal index As Integer) As Worksheet
             Get
-                If TypeOf index Is String Then
-                    Dim ws = book.Sheets.Find(Function(s) String.Equals(s.Name, index, StringComparison.OrdinalIgnoreCase))
-                    If ws Is Nothing Then Throw New ArgumentException("No worksheet named " & index)
-                    Return ws
-                End If
-                Return book.Sheets(CInt(index) - 1)
+                Return book.Sheets(index - 1)
             End Get
         End Property
         ''' <summary>Adds a new sheet before the active sheet, as the spreadsheet does.</summary>
@@ -109,9 +99,6 @@ Namespace OWC11
             Dim ws = book.AddSheet(book.NewSheetName(), i)
             book.Touch()
             Return ws
-        End Function
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return book.Sheets.GetEnumerator()
         End Function
     End Class
 
@@ -279,7 +266,6 @@ Namespace OWC11
 
     ''' <summary>A rectangle of cells on one sheet, from (Row, Column) to (Row2, Col2).</summary>
     Public Class Range
-        Implements IEnumerable
         Public ReadOnly Sheet As Worksheet
         Public ReadOnly Row As Integer
         Public ReadOnly Column As Integer
@@ -583,14 +569,6 @@ Namespace OWC11
                 If If(whole, String.Equals(t, s, cmp), t.IndexOf(s, cmp) >= 0) Then Return New Range(Sheet, r, c, r, c)
             Next
             Return Nothing
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Dim items As New List(Of Range)
-            For i = 1 To Count
-                items.Add(Item(i))
-            Next
-            Return items.GetEnumerator()
         End Function
     End Class
 
