@@ -70,7 +70,11 @@ Public Class ExcelTests
         Load(file)
         f.AxSpreadsheet1.ActiveSheet.Cells(2, 2).Select()
         f.AxSpreadsheet1.SetCellText(f.AxSpreadsheet1.ActiveCell, "99")
-        f.AxSpreadsheet1.ActiveSheet.Rows(3).Hidden = True
+        Dim ws = f.AxSpreadsheet1.ActiveSheet
+        ws.Rows(3).Hidden = True
+        ws.Cells(2, 1).HorizontalAlignment = mdlCommon.xlRight
+        ws.Cells(2, 1).Interior.Color = RGB(255, 0, 0)
+        ws.Columns(2).ColumnWidth = 20
         Run(Sub() f.bSave1.PerformClick(), Press("No"))
         Assert.Equal(10.0, Reopen(file).GetSheetAt(0).GetRow(1).GetCell(1).NumericCellValue)
         Run(Sub() f.bSave1.PerformClick(), Press("Yes"), Press("OK"))
@@ -81,6 +85,10 @@ Public Class ExcelTests
         Assert.Equal(99.0, sh.GetRow(1).GetCell(1).NumericCellValue)
         Assert.Equal("@", sh.GetRow(2).GetCell(0).CellStyle.GetDataFormatString())
         Assert.False(sh.GetRow(2).ZeroHeight)
+        Dim st = sh.GetRow(1).GetCell(0).CellStyle
+        Assert.Equal(HorizontalAlignment.Right, st.Alignment)
+        Assert.Equal(New Byte() {255, 0, 0}, CType(st.FillForegroundColorColor, Object).RGB)
+        Assert.Equal(20 * 256, sh.GetColumnWidth(1))
         Assert.Equal("Rows:  4 of  4", f.lRows1.Text)
     End Sub
 
