@@ -252,7 +252,7 @@ Namespace OWC11
             Book.Touch()
         End Sub
 
-        ''' <summary>Prints the visible rows of the sheet. Defined by the Excel stand-in.</summary>
+        ''' <summary>Prints the visible rows of the sheet through the printer stand-in (Excel.vb).</summary>
         Public Sub PrintOut()
             Printer.Print(Me)
         End Sub
