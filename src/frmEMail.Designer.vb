@@ -65,6 +65,7 @@ Partial Class frmEMail
         '
         'bOK
         '
+        Me.bOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.bOK.Location = New System.Drawing.Point(228, 220)
         Me.bOK.Name = "bOK"
         Me.bOK.Size = New System.Drawing.Size(75, 25)
