@@ -22,9 +22,13 @@ Public MustInherit Class UiTest
         End Get
     End Property
 
-    ''' <summary>Shows the main window, which runs its Load.</summary>
+    ''' <summary>
+    ''' Shows the main window, which runs its Load. Its open-file dialog starts in the working folder,
+    ''' not in the folder that Mono's dialog settings remember, which may be gone.
+    ''' </summary>
     Protected Function Open() As frmMain
         Run(Sub() Main.Show())
+        Main.dlgOpenXLS.InitialDirectory = Work
         Return Main
     End Function
 
