@@ -914,14 +914,14 @@ Public Class frmMain
     Private Sub AxSpreadsheet1_EndEdit(ByVal sender As System.Object, ByVal e As AxOWC11.ISpreadsheetEventSink_EndEditEvent) Handles AxSpreadsheet1.EndEdit
         With AxSpreadsheet1
             ' If header has been changed than update header
-            If .ActiveCell.Row = 1 Then cbxCol1.Items(.ActiveCell.Column - 1) = e.finalValue.Value.ToString
+            If .ActiveCell.Row = 1 And .ActiveCell.Column <= cbxCol1.Items.Count Then cbxCol1.Items(.ActiveCell.Column - 1) = e.finalValue.Value.ToString
         End With
     End Sub
 
     Private Sub AxSpreadsheet2_EndEdit(ByVal sender As System.Object, ByVal e As AxOWC11.ISpreadsheetEventSink_EndEditEvent) Handles AxSpreadsheet2.EndEdit
         With AxSpreadsheet2
             ' If header has been changed than update header
-            If .ActiveCell.Row = 1 Then cbxCol2.Items(.ActiveCell.Column - 1) = e.finalValue.Value.ToString
+            If .ActiveCell.Row = 1 And .ActiveCell.Column <= cbxCol2.Items.Count Then cbxCol2.Items(.ActiveCell.Column - 1) = e.finalValue.Value.ToString
         End With
     End Sub
 
@@ -961,7 +961,7 @@ Public Class frmMain
     Private Sub AxSpreadsheet3_EndEdit(ByVal sender As Object, ByVal e As AxOWC11.ISpreadsheetEventSink_EndEditEvent) Handles AxSpreadsheet3.EndEdit
         With AxSpreadsheet3
             ' If header has been changed than update header
-            If .ActiveCell.Row = 1 Then cbxCol3.Items(.ActiveCell.Column - 1) = e.finalValue.Value.ToString
+            If .ActiveCell.Row = 1 And .ActiveCell.Column <= cbxCol3.Items.Count Then cbxCol3.Items(.ActiveCell.Column - 1) = e.finalValue.Value.ToString
         End With
     End Sub
 

@@ -128,6 +128,10 @@ Public Class JobTests
         f.AxSpreadsheet2.ActiveSheet.Cells(1, 2).Select()
         f.AxSpreadsheet2.SetCellText(f.AxSpreadsheet2.ActiveCell, "Count")
         Assert.Equal("Id,Count", Items(f.cbxCol2))
+        ' A header typed past the listed columns leaves the list as it is.
+        f.AxSpreadsheet2.ActiveSheet.Cells(1, 3).Select()
+        f.AxSpreadsheet2.SetCellText(f.AxSpreadsheet2.ActiveCell, "Extra")
+        Assert.Equal("Id,Count", Items(f.cbxCol2))
         Run(Sub() f.Close(), Press("No"))
         Assert.StartsWith("Worksheet No  2 is not saved.", Messages.Single())
         Assert.True(f.Visible)
