@@ -496,12 +496,6 @@ Module mdlCommon
         If sR1 < 2 Then sR1 = 2
         If sR1 > sR2 Then Return Result
 
-        Try
-            MaxVal = CDbl(xlCont.ActiveSheet.Cells(sR1, sC1).Value)
-            MinVal = CDbl(xlCont.ActiveSheet.Cells(sR1, sC1).Value)
-        Catch ex As Exception
-        End Try
-
         Do While sR1 <= sR2 And Looseit
 
             If Not (xlCont.ActiveSheet.Rows(sR1).Hidden) Then
@@ -514,8 +508,8 @@ Module mdlCommon
                             VCur = CDbl(xlCont.ActiveSheet.Cells(sR1, iC).Value)
                             VSum = VSum + VCur
                             NoVals = NoVals + 1
-                            If VCur > MaxVal Then MaxVal = VCur
-                            If VCur < MinVal Then MinVal = VCur
+                            If NoVals = 1 Or VCur > MaxVal Then MaxVal = VCur
+                            If NoVals = 1 Or VCur < MinVal Then MinVal = VCur
                         Catch ex As Exception
                         End Try
                     End If
@@ -526,16 +520,16 @@ Module mdlCommon
         Loop
         Select Case op
             Case xlSum      'sum
-                Result = String.Format(VSum, "#.##")
+                Result = Format(VSum, "#0.##")
             Case xlAvg      'average
-                Result = CType(IIf(NoVals > 0, String.Format(VSum / NoVals, "#.##"), "#Div 0"), String)
+                Result = CType(IIf(NoVals > 0, Format(VSum / NoVals, "#0.##"), "#Div 0"), String)
             Case xlCount    'count
                 ' Str puts a leading space before a non-negative count.
                 Result = Str(NoVals)
             Case xlMax      'max
-                Result = String.Format(MaxVal, "#.##")
+                Result = Format(MaxVal, "#0.##")
             Case xlMin      'min
-                Result = String.Format(MinVal, "#.##")
+                Result = Format(MinVal, "#0.##")
         End Select
         Return Result
     End Function

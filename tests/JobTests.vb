@@ -92,6 +92,12 @@ Public Class JobTests
             got.Add(f.lResult1.Text)
         Next
         Assert.Equal({"15", "7.5", " 2", "10", "5", ""}, got)
+        ' A hidden first cell has no say in the max or the min.
+        ws.Range(ws.Cells(3, 2), ws.Cells(4, 2)).Select()
+        f.cbxTotal1.SelectedIndex = 3
+        Assert.Equal("5", f.lResult1.Text)
+        f.cbxTotal1.SelectedIndex = 4
+        Assert.Equal("5", f.lResult1.Text)
         f.cbxTotal1.SelectedIndex = 0
         ws.Cells(2, 2).Select()
         Assert.Equal("", f.lResult1.Text)
