@@ -169,34 +169,34 @@ Public Class frmMain
 
     Private Sub frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' Place elements on form according to form's size
-        Panel1.Top = 84
-        ' The three panels share the form height minus 208 equally. A form height of 538 gives
-        ' (538 - 208) / 3 = 110 per panel.
-        Panel1.Height = (Me.Height - 208) / 3
+        Panel1.Top = Panel1Top
+        ' The three panels share the form height minus HSubtr (208) equally. A form height of 538
+        ' gives (538 - 208) / 3 = 110 per panel.
+        Panel1.Height = (Me.Height - HSubtr) / 3
 
-        AxSpreadsheet1.Height = Panel1.Height - 4
+        AxSpreadsheet1.Height = Panel1.Height - DAx
 
-        ' Each panel's buttons sit 28 above it. The totals box is 4 below its bottom and the next
-        ' panel 32 below.
-        bLoad1.Top = Panel1.Top - 28
-        bSave1.Top = Panel1.Top - 28
-        bHideShow1.Top = Panel1.Top - 28
-        bPrint1.Top = Panel1.Top - 28
-        bMail1.Top = Panel1.Top - 28
+        ' Each panel's buttons sit BtnDiff (28) above it. The totals box is 4 below its bottom and
+        ' the next panel HInner (32) below.
+        bLoad1.Top = Panel1.Top - BtnDiff
+        bSave1.Top = Panel1.Top - BtnDiff
+        bHideShow1.Top = Panel1.Top - BtnDiff
+        bPrint1.Top = Panel1.Top - BtnDiff
+        bMail1.Top = Panel1.Top - BtnDiff
         lRows1.Top = bLoad1.Top + 13
 
         cbxTotal1.Top = Panel1.Top + Panel1.Height + 4
         lResult1.Top = Panel1.Top + Panel1.Height + 7
 
-        Panel2.Top = Panel1.Top + Panel1.Height + 32
+        Panel2.Top = Panel1.Top + Panel1.Height + HInner
         Panel2.Height = Panel1.Height
         AxSpreadsheet2.Height = AxSpreadsheet1.Height
 
-        bLoad2.Top = Panel2.Top - 28
-        bSave2.Top = Panel2.Top - 28
-        bHideShow2.Top = Panel2.Top - 28
-        bPrint2.Top = Panel2.Top - 28
-        bMail2.Top = Panel2.Top - 28
+        bLoad2.Top = Panel2.Top - BtnDiff
+        bSave2.Top = Panel2.Top - BtnDiff
+        bHideShow2.Top = Panel2.Top - BtnDiff
+        bPrint2.Top = Panel2.Top - BtnDiff
+        bMail2.Top = Panel2.Top - BtnDiff
         lRows2.Top = bLoad2.Top + 13
 
         cbxTotal2.Top = Panel2.Top + Panel2.Height + 4
@@ -204,15 +204,15 @@ Public Class frmMain
 
         ' Uses Panel1.Height, which equals Panel2.Height because all three panels are set to the
         ' same value.
-        Panel3.Top = Panel2.Top + Panel1.Height + 32
+        Panel3.Top = Panel2.Top + Panel1.Height + HInner
         Panel3.Height = Panel1.Height
         AxSpreadsheet3.Height = AxSpreadsheet1.Height
 
-        bLoad3.Top = Panel3.Top - 28
-        bSave3.Top = Panel3.Top - 28
-        bHideShow3.Top = Panel3.Top - 28
-        bPrint3.Top = Panel3.Top - 28
-        bMail3.Top = Panel3.Top - 28
+        bLoad3.Top = Panel3.Top - BtnDiff
+        bSave3.Top = Panel3.Top - BtnDiff
+        bHideShow3.Top = Panel3.Top - BtnDiff
+        bPrint3.Top = Panel3.Top - BtnDiff
+        bMail3.Top = Panel3.Top - BtnDiff
         lRows3.Top = bLoad3.Top + 13
 
         cbxTotal3.Top = Panel3.Top + Panel3.Height + 4
