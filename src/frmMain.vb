@@ -463,13 +463,13 @@ Public Class frmMain
             ' that differ only in case collapse to the first one seen in sheet 1.
             If cbxValues.FindStringExact(Temp1) = -1 Then
                 ' Find this value in the second and the third sheets
-                fv1 = fv2.Find(Temp1, AxSpreadsheet2.ActiveSheet.Cells(2, j2), , 1, 1, OWC11.XlSearchDirection.xlNext, False)
+                fv1 = fv2.Find(Temp1, AxSpreadsheet2.ActiveSheet.Cells(2, j2), , xlWhole, xlByRows, OWC11.XlSearchDirection.xlNext, False)
 
                 If Not fv1 Is Nothing Then
                     ' Add value to a combo box
                     cbxValues.Items.Add(Temp1)
                 Else
-                    fv1 = fv3.Find(Temp1, AxSpreadsheet3.ActiveSheet.Cells(2, k), , 1, 1, OWC11.XlSearchDirection.xlNext, False)
+                    fv1 = fv3.Find(Temp1, AxSpreadsheet3.ActiveSheet.Cells(2, k), , xlWhole, xlByRows, OWC11.XlSearchDirection.xlNext, False)
 
                     If Not fv1 Is Nothing Then
                         ' Add value to a combo box
@@ -612,9 +612,9 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Intercepts only command 10006. The built-in action is cancelled and the selected rows are
-    ''' deleted here instead, but only rows that are not hidden, so rows hidden by a filter survive
-    ''' the delete.
+    ''' Intercepts only command xlCommandDeleteRow. The built-in action is cancelled and the selected
+    ''' rows are deleted here instead, but only rows that are not hidden, so rows hidden by a filter
+    ''' survive the delete.
     ''' </summary>
     Private Sub AxSpreadsheet1_CommandBeforeExecute(ByVal sender As Object, ByVal e As AxOWC11.ISpreadsheetEventSink_CommandBeforeExecuteEvent) Handles AxSpreadsheet1.CommandBeforeExecute
         Dim bRec As Boolean = False
@@ -623,7 +623,7 @@ Public Class frmMain
         Dim hActive As Boolean = False
 
         ' Process delete event messing up with filters
-        If e.command <> 10006 Then Exit Sub
+        If e.command <> xlCommandDeleteRow Then Exit Sub
         e.cancel.Value = True
         bSS = AxSpreadsheet1.ScreenUpdating
         AxSpreadsheet1.ScreenUpdating = False
@@ -651,9 +651,9 @@ Public Class frmMain
     End Sub
 
     Private Sub AxSpreadsheet1_KeyUpEvent(ByVal sender As Object, ByVal e As AxOWC11.ISpreadsheetEventSink_KeyUpEvent) Handles AxSpreadsheet1.KeyUpEvent
-        ' Reacts only to shift state 2 with key code 70. Other modifier states with the same key
-        ' are ignored.
-        If e.shift = 2 And e.keyCode = 70 Then
+        ' Reacts only to shift state 2 (Ctrl) with the F key. Other modifier states with the same
+        ' key are ignored.
+        If e.shift = 2 And e.keyCode = Keys.F Then
             ' The find form is given its sheet, this form and the active cell value before it is
             ' shown. Show does not block.
             frmFind.xlo = AxSpreadsheet1
@@ -709,8 +709,8 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Same as the sheet 1 handler: command 10006 is cancelled and only the visible selected rows
-    ''' are deleted, bottom-up.
+    ''' Same as the sheet 1 handler: command xlCommandDeleteRow is cancelled and only the visible
+    ''' selected rows are deleted, bottom-up.
     ''' </summary>
     Private Sub AxSpreadsheet2_CommandBeforeExecute(ByVal sender As Object, ByVal e As AxOWC11.ISpreadsheetEventSink_CommandBeforeExecuteEvent) Handles AxSpreadsheet2.CommandBeforeExecute
         Dim bRec As Boolean = False
@@ -719,7 +719,7 @@ Public Class frmMain
         Dim hActive As Boolean = False
 
         ' Process delete event messing up with filters
-        If e.command <> 10006 Then Exit Sub
+        If e.command <> xlCommandDeleteRow Then Exit Sub
 
         e.cancel.Value = True
         bSS = AxSpreadsheet2.ScreenUpdating
@@ -742,7 +742,7 @@ Public Class frmMain
     End Sub
 
     Private Sub AxSpreadsheet2_KeyUpEvent(ByVal sender As Object, ByVal e As AxOWC11.ISpreadsheetEventSink_KeyUpEvent) Handles AxSpreadsheet2.KeyUpEvent
-        If e.shift = 2 And e.keyCode = 70 Then
+        If e.shift = 2 And e.keyCode = Keys.F Then
             frmFind.xlo = AxSpreadsheet2
             frmFind.oSource = Me
             frmFind.What = AxSpreadsheet2.ActiveCell.Value
@@ -926,8 +926,8 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Same as the sheet 1 handler: command 10006 is cancelled and only the visible selected rows
-    ''' are deleted, bottom-up.
+    ''' Same as the sheet 1 handler: command xlCommandDeleteRow is cancelled and only the visible
+    ''' selected rows are deleted, bottom-up.
     ''' </summary>
     Private Sub AxSpreadsheet3_CommandBeforeExecute(ByVal sender As Object, ByVal e As AxOWC11.ISpreadsheetEventSink_CommandBeforeExecuteEvent) Handles AxSpreadsheet3.CommandBeforeExecute
         Dim bRec As Boolean = False
@@ -936,7 +936,7 @@ Public Class frmMain
         Dim hActive As Boolean = False
 
         ' Process delete event messing up with filters
-        If e.command <> 10006 Then Exit Sub
+        If e.command <> xlCommandDeleteRow Then Exit Sub
 
         e.cancel.Value = True
         bSS = AxSpreadsheet3.ScreenUpdating
@@ -966,7 +966,7 @@ Public Class frmMain
     End Sub
 
     Private Sub AxSpreadsheet3_KeyUpEvent(ByVal sender As Object, ByVal e As AxOWC11.ISpreadsheetEventSink_KeyUpEvent) Handles AxSpreadsheet3.KeyUpEvent
-        If e.shift = 2 And e.keyCode = 70 Then
+        If e.shift = 2 And e.keyCode = Keys.F Then
             frmFind.xlo = AxSpreadsheet3
             frmFind.oSource = Me
             frmFind.What = AxSpreadsheet3.ActiveCell.Value

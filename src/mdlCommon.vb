@@ -694,8 +694,8 @@ Module mdlCommon
     Public Function FindValueEmbedded(ByVal xlObj As AxOWC11.AxSpreadsheet, ByVal What As Object, ByVal IgnoreCase As Boolean, ByVal bPartial As Boolean) As Boolean
         Dim sc As Object
         ' The search starts after the active cell, goes forward by rows, and matches part or all
-        ' of the cell (LookAt 2 or 1). A hit becomes the selection.
-        sc = xlObj.ActiveSheet.Cells.Find(What:=What, After:=xlObj.ActiveCell, LookAt:=IIf(bPartial, 2, 1), SearchOrder:=1, SearchDirection:=1, MatchCase:=Not (IgnoreCase))
+        ' of the cell. A hit becomes the selection.
+        sc = xlObj.ActiveSheet.Cells.Find(What:=What, After:=xlObj.ActiveCell, LookAt:=IIf(bPartial, xlPart, xlWhole), SearchOrder:=xlByRows, SearchDirection:=xlNext, MatchCase:=Not (IgnoreCase))
         If sc Is Nothing Then Return False
         sc.Select()
         Return True
