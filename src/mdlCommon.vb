@@ -26,15 +26,14 @@ Module mdlCommon
     Public Const BtnDiff As Integer = 28
 
     ''' <summary>
-    ''' These are operation codes for CalculateTotal, not Excel values. xlNone (5) returns an empty
-    ''' result.
+    ''' These are operation codes for CalculateTotal. opNone (5) returns an empty result.
     ''' </summary>
-    Public Const xlNone As Integer = 5
-    Public Const xlSum As Integer = 0
-    Public Const xlAvg As Integer = 1
-    Public Const xlCount As Integer = 2
-    Public Const xlMax As Integer = 3
-    Public Const xlMin As Integer = 4
+    Public Const opNone As Integer = 5
+    Public Const opSum As Integer = 0
+    Public Const opAvg As Integer = 1
+    Public Const opCount As Integer = 2
+    Public Const opMax As Integer = 3
+    Public Const opMin As Integer = 4
 
     Public DefaultGroupColor As Color
 
@@ -478,8 +477,8 @@ Module mdlCommon
         Looseit = True
         Dim Result As String
         Result = ""
-        If op = xlNone Then Return Result
-        ' A single cell or an xlNone operation gives an empty string.
+        If op = opNone Then Return Result
+        ' A single cell or an opNone operation gives an empty string.
         If xlCont.Selection.Cells.Count < 2 Then Return Result
         sC1 = xlCont.Selection.Column
         sR1 = xlCont.Selection.Row
@@ -519,16 +518,16 @@ Module mdlCommon
             sR1 = sR1 + 1
         Loop
         Select Case op
-            Case xlSum      'sum
+            Case opSum      'sum
                 Result = Format(VSum, "#0.##")
-            Case xlAvg      'average
+            Case opAvg      'average
                 Result = CType(IIf(NoVals > 0, Format(VSum / NoVals, "#0.##"), "#Div 0"), String)
-            Case xlCount    'count
+            Case opCount    'count
                 ' Str puts a leading space before a non-negative count.
                 Result = Str(NoVals)
-            Case xlMax      'max
+            Case opMax      'max
                 Result = Format(MaxVal, "#0.##")
-            Case xlMin      'min
+            Case opMin      'min
                 Result = Format(MinVal, "#0.##")
         End Select
         Return Result
