@@ -47,8 +47,8 @@ Public Class frmMain
     Private Function FindValue(ByVal xlObj As AxOWC11.AxSpreadsheet, ByVal What As Object, ByVal Col As Integer,
                                ByVal StartRow As Integer, ByVal Text As Boolean, ByVal IgnoreCase As Boolean) As Integer
         Dim OKToGo As Boolean
-        Dim LeftPartS As String
-        Dim LeftPartV As Object
+        Dim WhatText As String
+        Dim Cell As Object
         Dim LastRow, CurRow As Integer
 
         LastRow = xlObj.ActiveSheet.UsedRange.Rows.Count
@@ -57,22 +57,22 @@ Public Class frmMain
 
         ' Text mode compares displayed text, upper-cased on both sides when IgnoreCase is set.
         ' Value mode ignores this string.
-        LeftPartS = IIf(Text, IIf(IgnoreCase, UCase(What), What), "")
+        WhatText = IIf(Text, IIf(IgnoreCase, UCase(What), What), "")
 
         Do While Not OKToGo And CurRow <= LastRow
-            LeftPartV = xlObj.ActiveSheet.Cells(CurRow, Col)
+            Cell = xlObj.ActiveSheet.Cells(CurRow, Col)
             If Not Text Then
                 ' In value mode a comparison that throws is treated as no match instead of ending
                 ' the search.
                 Try
-                    OKToGo = (LeftPartV.Value = What)
+                    OKToGo = (Cell.Value = What)
                 Catch ex As Exception
                     OKToGo = False
                 End Try
             ElseIf IgnoreCase Then
-                OKToGo = (UCase(LeftPartV.Text) = LeftPartS)
+                OKToGo = (UCase(Cell.Text) = WhatText)
             Else
-                OKToGo = (LeftPartV.Text = LeftPartS)
+                OKToGo = (Cell.Text = WhatText)
             End If
 
             If Not OKToGo Then CurRow = CurRow + 1
@@ -404,9 +404,9 @@ Public Class frmMain
     ''' whatever the row order.
     ''' </summary>
     Public Sub DoMatch(ByVal pb As ProgressBar)
-        Dim j1, j2, jj1, k, k1, k2, k3 As Integer
-        Dim Temp1 As String
-        Dim fv1, fv2, fv3 As Object
+        Dim j1, j2, jj1, j3, k1, k2, k3 As Integer
+        Dim Key As String
+        Dim FoundCell, KeyRange2, KeyRange3 As Object
 
         ' Switching to View All first runs its handler, which turns every filter off before the
         ' list is rebuilt.
@@ -421,7 +421,7 @@ Public Class frmMain
         ' Take index of the column to be matched
         j1 = cbxCol1.SelectedIndex + 1
         j2 = cbxCol2.SelectedIndex + 1
-        k = cbxCol3.SelectedIndex + 1
+        j3 = cbxCol3.SelectedIndex + 1
         ' Take the number of rows in each sheet
         k1 = AxSpreadsheet1.ActiveSheet.UsedRange.Rows.Count
         k2 = AxSpreadsheet2.ActiveSheet.UsedRange.Rows.Count
@@ -431,7 +431,7 @@ Public Class frmMain
         ' are kept at least 1 so pb.Maximum is valid; with one row the loop below never runs.
         If j1 < 1 Then j1 = 1
         If j2 < 1 Then j2 = 1
-        If k < 1 Then k = 1
+        If j3 < 1 Then j3 = 1
         If k1 < 1 Then k1 = 1
         If k2 < 1 Then k2 = 1
         If k3 < 1 Then k3 = 1
@@ -447,33 +447,33 @@ Public Class frmMain
         AxSpreadsheet2.ScreenUpdating = False
         AxSpreadsheet3.ScreenUpdating = False
 
-        fv2 = AxSpreadsheet2.ActiveSheet.Range(AxSpreadsheet2.ActiveSheet.Cells(2, j2), _
-                                               AxSpreadsheet2.ActiveSheet.Cells(k2, j2))
-        fv3 = AxSpreadsheet3.ActiveSheet.Range(AxSpreadsheet3.ActiveSheet.Cells(2, k), _
-                                               AxSpreadsheet3.ActiveSheet.Cells(k3, k))
+        KeyRange2 = AxSpreadsheet2.ActiveSheet.Range(AxSpreadsheet2.ActiveSheet.Cells(2, j2), _
+                                                     AxSpreadsheet2.ActiveSheet.Cells(k2, j2))
+        KeyRange3 = AxSpreadsheet3.ActiveSheet.Range(AxSpreadsheet3.ActiveSheet.Cells(2, j3), _
+                                                     AxSpreadsheet3.ActiveSheet.Cells(k3, j3))
 
         ' Loop by rows the first spreadsheet
         For jj1 = 2 To k1
             ' jj1 never exceeds k1, which is pb.Maximum, so this assignment stays in range.
             pb.Value = jj1
             ' Take the value to be found
-            Temp1 = AxSpreadsheet1.ActiveSheet.Cells(jj1, j1).Text.Trim
-            If String.IsNullOrEmpty(Temp1) Then Temp1 = ""
+            Key = AxSpreadsheet1.ActiveSheet.Cells(jj1, j1).Text.Trim
+            If String.IsNullOrEmpty(Key) Then Key = ""
             ' ComboBox.FindStringExact ignores case, so each key goes into the list once. Keys
             ' that differ only in case collapse to the first one seen in sheet 1.
-            If cbxValues.FindStringExact(Temp1) = -1 Then
+            If cbxValues.FindStringExact(Key) = -1 Then
                 ' Find this value in the second and the third sheets
-                fv1 = fv2.Find(Temp1, AxSpreadsheet2.ActiveSheet.Cells(2, j2), , xlWhole, xlByRows, OWC11.XlSearchDirection.xlNext, False)
+                FoundCell = KeyRange2.Find(Key, AxSpreadsheet2.ActiveSheet.Cells(2, j2), , xlWhole, xlByRows, OWC11.XlSearchDirection.xlNext, False)
 
-                If Not fv1 Is Nothing Then
+                If Not FoundCell Is Nothing Then
                     ' Add value to a combo box
-                    cbxValues.Items.Add(Temp1)
+                    cbxValues.Items.Add(Key)
                 Else
-                    fv1 = fv3.Find(Temp1, AxSpreadsheet3.ActiveSheet.Cells(2, k), , xlWhole, xlByRows, OWC11.XlSearchDirection.xlNext, False)
+                    FoundCell = KeyRange3.Find(Key, AxSpreadsheet3.ActiveSheet.Cells(2, j3), , xlWhole, xlByRows, OWC11.XlSearchDirection.xlNext, False)
 
-                    If Not fv1 Is Nothing Then
+                    If Not FoundCell Is Nothing Then
                         ' Add value to a combo box
-                        cbxValues.Items.Add(Temp1)
+                        cbxValues.Items.Add(Key)
                     End If
                 End If
             Else

@@ -533,35 +533,35 @@ Module mdlCommon
         Return Result
     End Function
     Public Sub DoHideShow(ByVal xlObj As AxOWC11.AxSpreadsheet)
-        Dim sR, sC As Long
+        Dim iCur, iLast As Long
         Dim bHid As Boolean
         'Handle entire columns/rows
         If xlObj.Selection.Rows.Count = xlObj.Selection.EntireColumn.Rows.Count Then
-            sC = xlObj.Selection.Column + xlObj.Selection.Columns.Count - 1
-            sR = xlObj.Selection.Column
+            iLast = xlObj.Selection.Column + xlObj.Selection.Columns.Count - 1
+            iCur = xlObj.Selection.Column
             ' If any column in the selection is hidden, all of them are shown. If none is hidden,
             ' all of them are hidden.
-            Do While sR <= sC And Not bHid
-                bHid = xlObj.ActiveSheet.Columns(sR).Hidden
-                sR = sR + 1
+            Do While iCur <= iLast And Not bHid
+                bHid = xlObj.ActiveSheet.Columns(iCur).Hidden
+                iCur = iCur + 1
             Loop
             xlObj.ScreenUpdating = False
-            For sR = xlObj.Selection.Column To sC
-                xlObj.ActiveSheet.Columns(sR).Hidden = Not (bHid)
-            Next sR
+            For iCur = xlObj.Selection.Column To iLast
+                xlObj.ActiveSheet.Columns(iCur).Hidden = Not (bHid)
+            Next iCur
             xlObj.ScreenUpdating = True
         ElseIf xlObj.Selection.Columns.Count = xlObj.Selection.EntireRow.Columns.Count Then
-            sC = xlObj.Selection.Row + xlObj.Selection.Rows.Count - 1
-            sR = xlObj.Selection.Row
+            iLast = xlObj.Selection.Row + xlObj.Selection.Rows.Count - 1
+            iCur = xlObj.Selection.Row
             ' The same toggle applies to whole rows. Screen updating is left on afterwards.
-            Do While sR <= sC And Not bHid
-                bHid = xlObj.ActiveSheet.Rows(sR).Hidden
-                sR = sR + 1
+            Do While iCur <= iLast And Not bHid
+                bHid = xlObj.ActiveSheet.Rows(iCur).Hidden
+                iCur = iCur + 1
             Loop
             xlObj.ScreenUpdating = False
-            For sR = xlObj.Selection.Row To sC
-                xlObj.ActiveSheet.Rows(sR).Hidden = Not (bHid)
-            Next sR
+            For iCur = xlObj.Selection.Row To iLast
+                xlObj.ActiveSheet.Rows(iCur).Hidden = Not (bHid)
+            Next iCur
             xlObj.ScreenUpdating = True
         End If
     End Sub
@@ -798,9 +798,9 @@ Module mdlCommon
     Public Function FindAllValues(ByVal xlo As AxOWC11.AxSpreadsheet, ByVal c As Integer, ByVal What As String, ByVal pb As ProgressBar) As Integer
         Dim FoundList As Collection
         Dim i As Integer
-        Dim More As String
+        Dim WhatUpper As String
         FoundList = New Microsoft.VisualBasic.Collection
-        More = What.ToUpper
+        WhatUpper = What.ToUpper
         FindAllValues = 0
         Dim ur As OWC11.Range
         ur = xlo.ActiveSheet.UsedRange
@@ -816,7 +816,7 @@ Module mdlCommon
             pb.Value = i
             ' Matching is a case-insensitive substring test on the displayed text. An empty What
             ' matches every row, because InStr returns a position for an empty search string.
-            If InStr(ur.Cells(i, c).Text.ToUpper, More, CompareMethod.Text) > 0 Then FoundList.Add(i)
+            If InStr(ur.Cells(i, c).Text.ToUpper, WhatUpper, CompareMethod.Text) > 0 Then FoundList.Add(i)
         Next
         With pb
             ' The bar's maximum grows by the match count so the unhide pass continues from where
