@@ -132,8 +132,8 @@ Public Class frmMain
         lResult2.Text = ""
         cbxTotal3.SelectedIndex = 0
         lResult3.Text = ""
-        rbText.Checked = 1
-        flIgnoreCase.Checked = 1
+        rbText.Checked = True
+        flIgnoreCase.Checked = True
 
         Try
             xl = CreateObject("Excel.Application")
@@ -617,7 +617,6 @@ Public Class frmMain
     ''' survive the delete.
     ''' </summary>
     Private Sub AxSpreadsheet1_CommandBeforeExecute(ByVal sender As Object, ByVal e As AxOWC11.ISpreadsheetEventSink_CommandBeforeExecuteEvent) Handles AxSpreadsheet1.CommandBeforeExecute
-        Dim bRec As Boolean = False
         Dim bSS As Boolean
         Dim i As Long
         Dim hActive As Boolean = False
@@ -636,7 +635,6 @@ Public Class frmMain
                     If .Rows(i).Row = 1 Then hActive = True
 
                     .Rows(i).Delete()
-                    bRec = True
                 End If
             Next
         End With
@@ -713,7 +711,6 @@ Public Class frmMain
     ''' selected rows are deleted, bottom-up.
     ''' </summary>
     Private Sub AxSpreadsheet2_CommandBeforeExecute(ByVal sender As Object, ByVal e As AxOWC11.ISpreadsheetEventSink_CommandBeforeExecuteEvent) Handles AxSpreadsheet2.CommandBeforeExecute
-        Dim bRec As Boolean = False
         Dim bSS As Boolean
         Dim i As Long
         Dim hActive As Boolean = False
@@ -730,7 +727,6 @@ Public Class frmMain
                 If Not .Rows(i).Hidden Then
                     If .Rows(i).Row = 1 Then hActive = True
                     .Rows(i).Delete()
-                    bRec = True
                 End If
             Next
         End With
@@ -930,7 +926,6 @@ Public Class frmMain
     ''' selected rows are deleted, bottom-up.
     ''' </summary>
     Private Sub AxSpreadsheet3_CommandBeforeExecute(ByVal sender As Object, ByVal e As AxOWC11.ISpreadsheetEventSink_CommandBeforeExecuteEvent) Handles AxSpreadsheet3.CommandBeforeExecute
-        Dim bRec As Boolean = False
         Dim bSS As Boolean
         Dim i As Long
         Dim hActive As Boolean = False
@@ -947,7 +942,6 @@ Public Class frmMain
                 If Not .Rows(i).Hidden Then
                     If .Rows(i).Row = 1 Then hActive = True
                     .Rows(i).Delete()
-                    bRec = True
                 End If
             Next
         End With

@@ -249,7 +249,7 @@ Module mdlCommon
             If Not (FoundIt) Then i = i + 1
         Loop
 
-        Return CType(IIf(FoundIt, i, -1), Integer)
+        Return IIf(FoundIt, i, -1)
     End Function
 
     Public Function LoadExcelWorkbook(ByVal xlCont As Object, ByVal xlFile As String, ByRef XMLFile As String, ByRef xlFileFormat As Integer) As Boolean
@@ -310,13 +310,9 @@ Module mdlCommon
 
     Public Sub CopySheet1(ByVal xlSource As AxOWC11.AxSpreadsheet, ByVal xlDest As AxOWC11.AxSpreadsheet, ByVal SheetName As String)
         Dim xlNewSh As Object
-        Dim RG_B, RG_G, RG_R As Integer
         Dim i, j As Integer
-        RG_R = DefaultGroupColor.R
-        RG_G = DefaultGroupColor.G
-        RG_B = DefaultGroupColor.B
         Dim BackColor As Integer
-        BackColor = RGB(RG_R, RG_G, RG_B)
+        BackColor = RGB(DefaultGroupColor.R, DefaultGroupColor.G, DefaultGroupColor.B)
         xlNewSh = xlDest.Worksheets.Add
         Try
             ' If the name is taken, the sheet keeps the name the workbook gave it and the user is
@@ -350,13 +346,9 @@ Module mdlCommon
     ''' </summary>
     Public Sub CopySheet(ByRef xlSource As Object, ByRef xlDest As Object, ByVal SheetName As String)
         Dim xlNewSh As Object
-        Dim RG_B, RG_G, RG_R As Integer
         Dim i, j As Integer
-        RG_R = DefaultGroupColor.R
-        RG_G = DefaultGroupColor.G
-        RG_B = DefaultGroupColor.B
         Dim BackColor As Integer
-        BackColor = RGB(RG_R, RG_G, RG_B)
+        BackColor = RGB(DefaultGroupColor.R, DefaultGroupColor.G, DefaultGroupColor.B)
         xlNewSh = xlDest.Worksheets.Add
         Try
             xlNewSh.Name = SheetName
@@ -473,8 +465,6 @@ Module mdlCommon
         VSum = 0.0#
         NoVals = 0
         Dim sR1, sC1, sR2, sC2, iC As Integer
-        Dim Looseit As Boolean
-        Looseit = True
         Dim Result As String
         Result = ""
         If op = opNone Then Return Result
@@ -482,8 +472,6 @@ Module mdlCommon
         If xlCont.Selection.Cells.Count < 2 Then Return Result
         sC1 = xlCont.Selection.Column
         sR1 = xlCont.Selection.Row
-        sC2 = sC1
-
         sR2 = xlCont.Selection.Rows.Count + sR1 - 1
         sC2 = xlCont.Selection.Columns.Count + sC1 - 1
         ' The selection is clipped to the used range and row 1 is skipped. For example, a
@@ -495,11 +483,11 @@ Module mdlCommon
         If sR1 < 2 Then sR1 = 2
         If sR1 > sR2 Then Return Result
 
-        Do While sR1 <= sR2 And Looseit
+        Do While sR1 <= sR2
 
             If Not (xlCont.ActiveSheet.Rows(sR1).Hidden) Then
                 iC = sC1
-                Do While iC <= sC2 And Looseit
+                Do While iC <= sC2
                     If Not (xlCont.ActiveSheet.Columns(iC).Hidden) Then
                         Try
                             ' Cells that CDbl cannot convert are skipped and do not count. Hidden
@@ -521,7 +509,7 @@ Module mdlCommon
             Case opSum      'sum
                 Result = Format(VSum, "#0.##")
             Case opAvg      'average
-                Result = CType(IIf(NoVals > 0, Format(VSum / NoVals, "#0.##"), "#Div 0"), String)
+                Result = IIf(NoVals > 0, Format(VSum / NoVals, "#0.##"), "#Div 0")
             Case opCount    'count
                 ' Str puts a leading space before a non-negative count.
                 Result = Str(NoVals)
@@ -745,10 +733,8 @@ Module mdlCommon
         Dim i, j As Integer
         Dim bSU As Boolean
 
-        i = 1
         Dim bT As Boolean: bT = False
         Dim bCF As Boolean: bCF = False
-        Dim bDone As Boolean: bDone = False
         Dim bForce As Boolean: bForce = False
         Dim WSheet As OWC11.Worksheet
         WSheet = xlObj.ActiveSheet
@@ -777,7 +763,6 @@ Module mdlCommon
                         ' Answering No stops the check for all remaining columns.
                         bForce = True
                     End If
-                    bDone = True
                 End If
                 j = j + 1
             Loop
